@@ -99,7 +99,7 @@ Public Class DBLayer
     ''' </summary>
     Public Shared Function UpdateZuweisungGrp(ds As TORTERIODataSource, dr As DataRow, sqlid As Integer) As Boolean
         Try
-            Dim strsql As String = "select * from t_daten_export_zuw where grpid=" & dr("grpid") & vbCrLf
+            Dim strsql As String = "select * from t_daten_export_zuw where grpid=" & dr("grpid") & " and sqlid=" & sqlid & vbCrLf
             Dim dtzuw As DataTable = ds.RunQuery(strsql)
             Dim oins As New InsertUpateManager(ds, "T_DATEN_EXPORT_ZUW")
             If dtzuw.Rows.Count = 0 Then
@@ -140,7 +140,7 @@ Public Class DBLayer
     ''' </summary>
     Public Shared Function UpdateZuweisungUser(ds As TORTERIODataSource, dr As DataRow, sqlid As Integer) As Boolean
         Try
-            Dim strsql As String = "select * from t_daten_export_zuw where userid=" & dr("userid") & vbCrLf
+            Dim strsql As String = "select * from t_daten_export_zuw where userid=" & dr("userid") & " and sqlid=" & sqlid & vbCrLf
             Dim dtzuw As DataTable = ds.RunQuery(strsql)
             Dim oins As New InsertUpateManager(ds, "T_DATEN_EXPORT_ZUW")
             If dtzuw.Rows.Count = 0 Then

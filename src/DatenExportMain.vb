@@ -361,6 +361,9 @@ Imports System.Text.RegularExpressions
         End Try
     End Sub
 
+    'Zahl der Batches, deren Callback noch aussteht
+    Private m_OffeneBatches As Integer
+
     'Führt das executesstatement asynchron aus
     Private Sub ExecuteNonQuery(tcmd As SqlClient.SqlCommand)
         ' Starts the batch and returns at once, and the result arrives in ExecuteNonQueryCallback.
@@ -370,8 +373,14 @@ Imports System.Text.RegularExpressions
             'Startet die ExecutesQuery (asynchrone Ausführung)
             'Zeit unendlich machen
             tcmd.CommandTimeout = 0
+            ' SqlClient runs one command at a time on the connection, so the batch before must
+            ' have ended in ExecuteNonQueryCallback first.
+            Do While m_OffeneBatches > 0
+                Application.DoEvents()
+            Loop
             'Sobald das Statement ausgeführt wurde, wird ein Callback in ausgeführt
             tcmd.BeginExecuteNonQuery(AddressOf ExecuteNonQueryCallback, tcmd)
+            Threading.Interlocked.Increment(m_OffeneBatches)
         Catch ex As Exception
             LogHandler.ShowError(GetType(DatenExportMain), "Fehler " & ex.Message, ex)
         End Try
@@ -396,6 +405,8 @@ Imports System.Text.RegularExpressions
             'Ausgabe liegt in einem anderen Thread, deshalb hier ein delegate nötig
             Invoke(New Action(Of String)(AddressOf DisplayResult), ex.Message.ToString)
             LogHandler.ShowError(GetType(DatenExportMain), " " & ex.Message, ex)
+        Finally
+            Threading.Interlocked.Decrement(m_OffeneBatches)
         End Try
     End Sub
 
