@@ -5,7 +5,7 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
-dotnet build DatenExport.sln -nologo -v q
+dotnet build DatenExport.slnx -nologo -v q
 projekt=$(realpath "${1:-stubs/Host/Projekt.xml}")
 mkdir -p data
 mono stubs/SqlServer/bin/Debug/net48/SqlServer.exe 14330 data/DatenExport.db src/DatenExport.sql stubs/TORTERIO/Host.sql > data/server.log &

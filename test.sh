@@ -3,7 +3,7 @@
 set -uo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
-dotnet build DatenExport.sln -nologo -v q || exit 1
+dotnet build DatenExport.slnx -nologo -v q || exit 1
 runner=$(ls "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
 log=$(mktemp)
 xvfb-run -a -s "-screen 0 1280x800x24" mono "$runner" tests/GarlaRen.Tests/bin/Debug/net48/GarlaRen.Tests.dll -noshadow -parallel none | tee "$log"

@@ -81,9 +81,10 @@ Friend Class TdsSession
     Private Sub Send(data As Byte())
         Dim offset = 0
         Dim id = 1
+        Dim last = False
         Do
             Dim n = Math.Min(m_PacketSize - 8, data.Length - offset)
-            Dim last = offset + n = data.Length
+            last = offset + n = data.Length
             Dim packet(n + 7) As Byte
             packet(0) = 4
             packet(1) = If(last, 1, 0)

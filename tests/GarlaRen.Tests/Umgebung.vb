@@ -89,6 +89,11 @@ Public Module Werkzeug
         Return CType(If(p IsNot Nothing, p.GetValue(obj), obj.GetType().GetField(name, Alle).GetValue(obj)), T)
     End Function
 
+    ''' <summary>The common dialog (FontDialog, OpenFileDialog, ...) that a modal form shows.</summary>
+    Public Function DialogVon(Of T)(f As Form) As T
+        Return CType(f.GetType().GetField("owner", Alle).GetValue(f), T)
+    End Function
+
     ''' <summary>Calls a private method, e.g. an event handler.</summary>
     Public Function Rufe(obj As Object, methode As String, ParamArray args As Object()) As Object
         Return obj.GetType().GetMethod(methode, Alle).Invoke(obj, args)
