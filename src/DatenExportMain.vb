@@ -1098,7 +1098,7 @@ Imports System.Text.RegularExpressions
             Dim msg As MsgBoxResult = MsgBox("Wollen Sie die Kategorie wirklich löschen?. " & vbNewLine & "Die zugehörigen SQLs werden ebenfalls gelöscht.", MsgBoxStyle.Question + MsgBoxStyle.YesNo)
             If msg = MsgBoxResult.Yes Then
                 If DBLayer.DeleteKategorieByKategorieID(m_ds, CInt(trv1.SelectedNode.Name)) Then
-                    trv1.Nodes.Remove(trv1.SelectedNode)
+                    trv1.SelectedNode.Remove()
                 End If
             End If
         Catch ex As Exception

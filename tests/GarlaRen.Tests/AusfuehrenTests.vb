@@ -84,7 +84,9 @@ Public Class AusfuehrenTests
         Ctl(Of FastColoredTextBox)(p, "tbsql").Text = "update gibtsnicht set a = 1"
         Dim texte = MitDialogen(Sub()
                                     Klick(p, "cmdAusfuehren_Click")
-                                    WarteBis(Function() Ergebnis(p).Text.Contains("gibtsnicht"))
+                                    WarteBis(Function() Ctl(Of Integer)(p, "m_OffeneBatches") = 0)
                                 End Sub)
+        Assert.Contains("gibtsnicht", Ergebnis(p).Text)
+        Assert.Contains(texte, Function(t) t.Contains("gibtsnicht"))
     End Sub
 End Class

@@ -15,8 +15,13 @@ Public Class BaumTests
         Return Ctl(Of TreeView)(p, "trv1")
     End Function
 
+    ''' <summary>Types the name into the node's label editor and ends the edit, as the user does.</summary>
     Private Shared Sub Umbenennen(p As DatenExportMain, knoten As TreeNode, name As String)
-        Rufe(p, "trv1_AfterLabelEdit", Baum(p), New NodeLabelEditEventArgs(knoten, name))
+        Baum(p).LabelEdit = True
+        If Not knoten.IsEditing Then knoten.BeginEdit()
+        Dim editor = GetType(TreeView).GetField("edit_text_box", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        CType(editor.GetValue(Baum(p)), TextBox).Text = name
+        knoten.EndEdit(False)
     End Sub
 
     <Fact>
