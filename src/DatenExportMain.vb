@@ -1130,7 +1130,7 @@ Imports System.Text.RegularExpressions
     'Schließt alle TAbs (außer SQl-Ausführen)
     Private Sub cmnAlleSchliessen_Click(sender As System.Object, e As System.EventArgs) Handles cmnAlleSchliessen.Click
         Try
-            For Each T As TabPage In TabSQL.TabPages
+            For Each T As TabPage In TabSQL.TabPages.Cast(Of TabPage).ToList()
                 If T.Text <> "SQL" Then
                     ' SaveFSCBox works on m_SelTabPage, so each tab is made current before it can
                     ' be saved.
