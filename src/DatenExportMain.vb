@@ -374,7 +374,7 @@ Imports System.Text.RegularExpressions
             'Zeit unendlich machen
             tcmd.CommandTimeout = 0
             ' SqlClient runs one command at a time on the connection, so the batch before must
-            ' have ended in ExecuteNonQueryCallback first.
+            ' have ended in ExecuteNonQueryCallback first; the batches run in their order.
             Do While m_OffeneBatches > 0
                 Application.DoEvents()
             Loop
