@@ -677,6 +677,9 @@ Imports System.Text.RegularExpressions
                             ' Every changed tab is saved with the current radSelect state as its
                             ' select flag, whatever kind the statement was loaded as.
                             If DBLayer.InsertSQL(m_ds, drSql.Item("kategorieid"), mctrl.Text, drSql.Item("beschreibung").ToString, drSql.Item("autoid"), True, radSelect.Checked) Then
+                                ' The row is the node's Tag too, so a tab opened later shows the
+                                ' saved text.
+                                drSql.Item("sqlstatement") = mctrl.Text
                                 ' Removing "*" and then spaces strips the marker, so "Umsatz *"
                                 ' becomes "Umsatz". A description that itself ends in spaces or
                                 ' asterisks loses them from the tab text too.
@@ -726,7 +729,7 @@ Imports System.Text.RegularExpressions
 
             ' not the dragged node and not a descendant
             ' of the dragged node.
-            If Not (target.SelectedNode Is targetNode) AndAlso targetNode.Level = 1 Then
+            If Not (target.SelectedNode Is targetNode) AndAlso targetNode IsNot Nothing AndAlso targetNode.Level = 1 Then
                 target.SelectedNode = targetNode
                 ' Retrieve the node that was dragged.
                 Dim draggedNode As TreeNode = e.Data.GetData("System.Windows.Forms.TreeNode")
@@ -800,7 +803,9 @@ Imports System.Text.RegularExpressions
     Private Sub trv1_MouseClick(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles trv1.MouseClick
         trv1.LabelEdit = True
         m_node = trv1.GetNodeAt(e.X, e.Y)
-        m_node.BeginEdit()
+        If m_node IsNot Nothing Then
+            m_node.BeginEdit()
+        End If
     End Sub
 
     Private Sub trv1_BeforeLabelEdit(sender As System.Object, e As System.Windows.Forms.NodeLabelEditEventArgs) Handles trv1.BeforeLabelEdit
@@ -830,8 +835,10 @@ Imports System.Text.RegularExpressions
                             DBLayer.UpdateNodeLevel1(m_ds, e.Label, CInt(e.Node.Name))
                         ElseIf e.Node.Level = 2 Then
                             DBLayer.UpdateNodeLevel2(m_ds, e.Label, CInt(e.Node.Name))
-                            ' Renames the selected editor tab to the new description.
+                            ' Renames the selected editor tab and the node's row, which a tab
+                            ' opened later takes its title from.
                             m_SelTabPage.Text = e.Label
+                            DirectCast(e.Node.Tag, DataRow)("beschreibung") = e.Label
                         End If
                         e.Node.EndEdit(False)
                     Else
@@ -962,15 +969,15 @@ Imports System.Text.RegularExpressions
 
     ''' <summary>
     ''' Records the caret when the editor loses focus, which happens when the user starts dragging
-    ''' from the table tree. tbsql_DragDrop inserts at this offset, not at the mouse position. Until
-    ''' AktuelleFastColorTextboxSetzen has run once, m_SelectedFSCBox is Nothing and the offset
-    ''' stays 0.
+    ''' from the table tree. tbsql_DragDrop inserts at this offset, not at the mouse position. The
+    ''' caret is read from the editor that is left, the sender.
     ''' </summary>
     Private Sub tbsql_Leave(sender As System.Object, e As System.EventArgs) Handles tbsql.Leave
         Try
-            If m_SelectedFSCBox IsNot Nothing Then
-                m_tbsqlCursorPos = m_SelectedFSCBox.SelectionStart
-                m_tbsqlZeile = m_SelectedFSCBox.SelectionLength
+            Dim verlassen As FCTB.FastColoredTextBox = DirectCast(sender, FCTB.FastColoredTextBox)
+            If verlassen IsNot Nothing Then
+                m_tbsqlCursorPos = verlassen.SelectionStart
+                m_tbsqlZeile = verlassen.SelectionLength
             End If
         Catch ex As Exception
             LogHandler.ShowError(GetType(DatenExportMain), "Fehler " & ex.Message, ex)
@@ -1008,15 +1015,11 @@ Imports System.Text.RegularExpressions
 
     ''' <summary>
     ''' Creates the statement in the database first to get its key. It then adds a matching node
-    ''' with the placeholder name "__" and opens it for renaming. Clearing tbsql raises
-    ''' tbSql_TextChanged, which enables cmdSave. The button is switched off again further down so
-    ''' the new empty entry does not count as a change.
+    ''' with the placeholder name "__" and opens it for renaming. The new statement opens in a tab
+    ''' of its own with an empty editor, so tbsql keeps its text. cmdSave is switched off further
+    ''' down so the new empty entry does not count as a change.
     ''' </summary>
     Private Sub add_sql_Click(sender As System.Object, e As System.EventArgs) Handles add_sql.Click
-        'Die Textbox in dem ein neues Statement angelegt wird muss leer sein
-        'Wird zum Beispiel ein neues SQL angelegt, nach dem Kopieren eines SQLs, so ist dort noch der Text vorhanden und wird daher übernommen
-        tbsql.Text = ""
-
         'In der Datenbank den neuen Eintrag anlegen
         Dim NewKey As String = CStr(DBLayer.InsertSQL(m_ds, "__", CInt(trv1.SelectedNode.Name)))
 
@@ -1079,8 +1082,8 @@ Imports System.Text.RegularExpressions
                 m_DicOfSqlTextboxes.Remove(m_SelTabPage.Tag)
                 TabSQL.TabPages.Remove(m_SelTabPage)
                 DBLayer.DeleteSQLByAutoid(m_ds, CInt(trv1.SelectedNode.Name))
-                trv1.Nodes.Remove(trv1.SelectedNode)
                 m_Katname = trv1.SelectedNode.Parent.Text
+                trv1.SelectedNode.Remove()
 
                 ' The tree is rebuilt from the database and the category is selected again by its
                 ' name.
@@ -1173,6 +1176,7 @@ Imports System.Text.RegularExpressions
             If m_SelTabPage.Text <> "SQL" Then
                 Dim drSql As DataRow = DirectCast(m_DicOfSqlTextboxes.Item(m_SelTabPage.Tag).Tag, DataRow)
                 If DBLayer.InsertSQL(m_ds, drSql("kategorieid"), m_DicOfSqlTextboxes.Item(m_SelTabPage.Tag).Text, drSql.Item("beschreibung").ToString, drSql.Item("autoid"), True, radSelect.Checked) Then
+                    drSql.Item("sqlstatement") = m_DicOfSqlTextboxes.Item(m_SelTabPage.Tag).Text
                     m_SelTabPage.Text = m_SelTabPage.Text.TrimEnd("*"c)
                     m_SelTabPage.Text = m_SelTabPage.Text.TrimEnd(" "c)
                     If Bestaetigung Then
@@ -1208,13 +1212,14 @@ Imports System.Text.RegularExpressions
 
     ''' <summary>
     ''' Checks the statement kind chosen by the radio buttons against the matching policy and stores
-    ''' the kind in m_sqlArt as a side effect. Only a zero-length string is rejected as empty. It
-    ''' returns False after writing a message, and LoadDGDaten and the export buttons stop then.
+    ''' the kind in m_sqlArt as a side effect. Text of only blanks and line breaks is rejected as
+    ''' empty. It returns False after writing a message, and LoadDGDaten and the export buttons stop
+    ''' then.
     ''' </summary>
     Private Function tbSqlUeberpruefung(SqlSatement As String) As Boolean
         Try
             'Löschen von Newlines und führenden Leereinträgen
-            SqlSatement.ToLower.TrimStart(" "c)
+            SqlSatement = SqlSatement.ToLower.TrimStart()
 
             If SqlSatement <> String.Empty Then
                 If radSelect.Checked Then
@@ -1734,18 +1739,20 @@ Imports System.Text.RegularExpressions
 
     Private Sub cmdFolderAuswahl_Click(sender As System.Object, e As System.EventArgs) Handles cmdFolderAuswahl.Click
         Dim myFolderBrowserDialog As FolderBrowserDialog = New FolderBrowserDialog()
-        myFolderBrowserDialog.ShowDialog()
         ' The file name is always Export.xxx, and the export handlers put the real extension in
-        ' place of xxx.
-        tbFolderAusgabe.Text = myFolderBrowserDialog.SelectedPath & "\Export.xxx"
+        ' place of xxx. Cancelling keeps the path set before.
+        If myFolderBrowserDialog.ShowDialog() = DialogResult.OK Then
+            tbFolderAusgabe.Text = myFolderBrowserDialog.SelectedPath & "\Export.xxx"
+        End If
     End Sub
 
     Private Sub FolderAuswahl(ext As String)
         ' Asks for a folder only while no output path is set, and later exports reuse the path.
         If tbFolderAusgabe.Text = String.Empty Then
             Dim myFolderBrowserDialog As FolderBrowserDialog = New FolderBrowserDialog()
-            myFolderBrowserDialog.ShowDialog()
-            tbFolderAusgabe.Text = myFolderBrowserDialog.SelectedPath & "\Export." & ext
+            If myFolderBrowserDialog.ShowDialog() = DialogResult.OK Then
+                tbFolderAusgabe.Text = myFolderBrowserDialog.SelectedPath & "\Export." & ext
+            End If
         End If
     End Sub
 
@@ -1782,9 +1789,9 @@ Imports System.Text.RegularExpressions
     End Sub
 
     Private Sub AlterStatementAnzeigenToolStripMenuItem_Click(sender As Object, e As System.EventArgs) Handles cmnuAlterStatement.Click
-        Dim sView As String = trv_tabellen.SelectedNode.Text
-        ' Single quotes in the view name are doubled for the literal, so Kunden'Alt becomes
-        ' Kunden''Alt. object_id resolves the unqualified name in the default schema.
+        ' The view's name is qualified with its schema, the parent node. Single quotes are doubled
+        ' for the literal, so Kunden'Alt becomes Kunden''Alt.
+        Dim sView As String = trv_tabellen.SelectedNode.Parent.Text & "." & trv_tabellen.SelectedNode.Text
         Dim sSQL As String = "select definition
 																				from sys.objects     o
 																				join sys.sql_modules m on m.object_id = o.object_id

@@ -10,6 +10,7 @@ Imports Spire.DataExport.XML
 Imports Spire.DataExport.SQL
 Imports Spire.DataExport.XLSX
 Imports Spire.DataExport.PDF
+Imports System.Text.RegularExpressions
 
 Public Class Exports
     ''' <summary>
@@ -47,12 +48,13 @@ Public Class Exports
             ' The query runs here, with tsql executed verbatim. The file is then written and,
             ' through ActionAfterExport, opened in its viewer before this call returns.
             r1.SaveToFile()
-            m_ds.CloseConnection()
         Catch e As Exception
             ' Every exception from connecting, querying, writing or opening the viewer ends here.
             ' It is shown to the user and not rethrown, so the caller cannot tell a failed export
             ' from a successful one. This holds for all six exports.
             LogHandler.ShowError(GetType(Exports), "Fehler beim PDF-Export " & e.Message, e)
+        Finally
+            m_ds.CloseConnection()
         End Try
     End Sub
     Public Shared Sub ExportXLS(ByVal m_ds As TORTERIODataSource, ByVal tsql As String, ByVal FileName As String)
@@ -88,9 +90,10 @@ Public Class Exports
             r1.SQLCommand = cmd
             r1.FileName = FileName
             r1.SaveToFile()
-            m_ds.CloseConnection()
         Catch e As Exception
             LogHandler.ShowError(GetType(Exports), "Fehler beim Excel-Export " & e.Message, e)
+        Finally
+            m_ds.CloseConnection()
         End Try
     End Sub
     Public Shared Sub ExportHTML(ByVal m_ds As TORTERIODataSource, ByVal tsql As String, ByVal FileName As String)
@@ -113,9 +116,10 @@ Public Class Exports
             r2.SQLCommand = cmd
             r2.FileName = FileName
             r2.SaveToFile()
-            m_ds.CloseConnection()
         Catch e As Exception
             LogHandler.ShowError(GetType(Exports), "Fehler beim HTML-Export " & e.Message, e)
+        Finally
+            m_ds.CloseConnection()
         End Try
     End Sub
     Public Shared Sub ExportRTF(ByVal m_ds As TORTERIODataSource, ByVal tsql As String, ByVal FileName As String)
@@ -142,9 +146,10 @@ Public Class Exports
             r1.SQLCommand = cmd
             r1.FileName = FileName
             r1.SaveToFile()
-            m_ds.CloseConnection()
         Catch e As Exception
             LogHandler.ShowError(GetType(Exports), "Fehler beim RTF-Export " & e.Message, e)
+        Finally
+            m_ds.CloseConnection()
         End Try
     End Sub
     Public Shared Sub ExportXML(ByVal m_ds As TORTERIODataSource, ByVal tsql As String, ByVal FileName As String)
@@ -163,9 +168,10 @@ Public Class Exports
             r1.SQLCommand = cmd
             r1.FileName = FileName
             r1.SaveToFile()
-            m_ds.CloseConnection()
         Catch e As Exception
             LogHandler.ShowError(GetType(Exports), "Fehler beim XML-Export " & e.Message, e)
+        Finally
+            m_ds.CloseConnection()
         End Try
     End Sub
     Public Shared Sub ExportSQLScript(ByVal m_ds As TORTERIODataSource, ByVal tsql As String, ByVal FileName As String)
@@ -180,17 +186,21 @@ Public Class Exports
             r1.DataFormats.[Float] = "#,###,##0.00"
             r1.DataFormats.Integer = "#,###,##0"
             r1.DataFormats.Time = "H:mm"
-            ' A fixed table name is written into the script. It is not taken from tsql.
+            ' The inserts go into the first table after FROM in tsql. A statement without one keeps
+            ' the placeholder name.
             r1.TableName = "TestTable"
+            Dim tabelle As Match = Regex.Match(tsql, "\bfrom\s+([^\s;,()]+)", RegexOptions.IgnoreCase)
+            If tabelle.Success Then r1.TableName = tabelle.Groups(1).Value
             m_ds.OpenConnection()
             Dim cmd As System.Data.Common.DbCommand = m_ds.Connection.CreateCommand()
             cmd.CommandText = tsql
             r1.SQLCommand = cmd
             r1.FileName = FileName
             r1.SaveToFile()
-            m_ds.CloseConnection()
         Catch e As Exception
             LogHandler.ShowError(GetType(Exports), "Fehler beim SQL-Script-Export " & e.Message, e)
+        Finally
+            m_ds.CloseConnection()
         End Try
     End Sub
     Public Shared Sub ExportCSV(ByVal m_ds As TORTERIODataSource, ByVal tsql As String, ByVal FileName As String)
@@ -210,9 +220,10 @@ Public Class Exports
             r1.SQLCommand = cmd
             r1.FileName = FileName
             r1.SaveToFile()
-            m_ds.CloseConnection()
         Catch e As Exception
             LogHandler.ShowError(GetType(Exports), "Fehler beim CSV-Export " & e.Message, e)
+        Finally
+            m_ds.CloseConnection()
         End Try
     End Sub
 End Class

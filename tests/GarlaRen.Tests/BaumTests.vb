@@ -27,6 +27,7 @@ Public Class BaumTests
     <Fact>
     Public Sub J7_Kategorie_und_SQL_anlegen_benennen_und_loeschen()
         Dim p = U.Starte()
+        Rufe(p, "trv1_MouseClick", Baum(p), New MouseEventArgs(MouseButtons.Left, 1, 5, Baum(p).Height - 5, 0))
         Baum(p).SelectedNode = Baum(p).Nodes(0)
         Klick(p, "add_kat_Click")
         Dim kat = Baum(p).SelectedNode
@@ -35,11 +36,19 @@ Public Class BaumTests
         Umbenennen(p, kat, "J7 Kategorie")
         Assert.Equal("J7 Kategorie", U.Ds.GetValue("select kategorie from t_daten_export_kategorie where autoid=" & kat.Name, "kategorie"))
 
+        Dim tbsql = Ctl(Of FastColoredTextBoxNS.FastColoredTextBox)(p, "tbsql")
+        tbsql.Text = "select 1"
         Klick(p, "add_sql_Click")
+        Assert.Equal("select 1", tbsql.Text)
         Dim sql = Baum(p).SelectedNode
         Assert.Equal("__", sql.Text)
         Assert.Same(kat, sql.Parent)
         Umbenennen(p, sql, "J7 SQL")
+        ' Closed and opened again, the tab carries the new name.
+        Klick(p, "cmnClose_Click")
+        Baum(p).SelectedNode = kat
+        Baum(p).SelectedNode = sql
+        Assert.Equal("J7 SQL", Ctl(Of TabControl)(p, "TabSQL").SelectedTab.Text)
         Dim dt = DBLayer.GetSQLsByKategorie(U.Ds, CInt(kat.Name))
         Assert.Equal("J7 SQL", dt.Rows.Cast(Of DataRow).Single()("beschreibung"))
 
@@ -86,6 +95,10 @@ Public Class BaumTests
         Dim e As New DragEventArgs(New DataObject(knoten), 0, punkt.X, punkt.Y, DragDropEffects.Move, DragDropEffects.None)
         Rufe(p, "TreeView1_DragOver", trv, e)
         Assert.Equal(DragDropEffects.Move, e.Effect)
+        Dim leer = trv.PointToScreen(New Point(5, trv.Height - 5))
+        Dim ueberLeer As New DragEventArgs(New DataObject(knoten), 0, leer.X, leer.Y, DragDropEffects.Move, DragDropEffects.None)
+        Rufe(p, "TreeView1_DragOver", trv, ueberLeer)
+        Assert.Equal(DragDropEffects.None, ueberLeer.Effect)
         Rufe(p, "TreeView1_DragDrop", trv, e)
 
         Assert.Equal(nach, CInt(U.Ds.GetValue("select kategorieid from t_daten_export where autoid=" & sqlId, "kategorieid")))

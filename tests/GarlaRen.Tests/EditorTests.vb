@@ -71,6 +71,10 @@ Public Class EditorTests
         Dim tbsql = Ctl(Of FastColoredTextBox)(p, "tbsql")
         Assert.Equal({"Speichern erfolgreich"}, MitDialogen(Sub() Rufe(p, "tbSql_KeyDown", tbsql, New KeyEventArgs(Keys.Control Or Keys.S))))
         Assert.Equal("select 2", Gespeichert(sqlId))
+        Klick(p, "cmnClose_Click")
+        Ctl(Of TreeView)(p, "trv1").SelectedNode = Ctl(Of TreeView)(p, "trv1").Nodes(0)
+        Oeffne(p, kat, sqlId)
+        Assert.Equal("select 2", Editor(p).Text)
 
         Tabs(p).SelectedIndex = 0
         tbsql.Text = "select 3"

@@ -65,6 +65,8 @@ Public Class TabellenTests
         Dim ordner = Path.Combine(U.Ordner(), "export")
         Directory.CreateDirectory(ordner)
         Ctl(Of TextBox)(p, "tbFolderAusgabe").Text = ordner & "\Export.xxx"
+        MitDialogen(Sub() Klick(p, "cmdFolderAuswahl_Click"))
+        Assert.Equal(ordner & "\Export.xxx", Ctl(Of TextBox)(p, "tbFolderAusgabe").Text)
         Assert.Equal({"Zuerst bitte das SQL-Ausführen."}, MitDialogen(Sub() Klick(p, "cmdCSV_Click")))
 
         Ctl(Of FastColoredTextBox)(p, "tbsql").Text = "select id, name from ixuser order by id"
@@ -86,7 +88,7 @@ Public Class TabellenTests
         Assert.Contains("meier", File.ReadAllText(datei("rtf")))
         Assert.Contains("<td>schulz</td>", File.ReadAllText(datei("html")))
         Dim skript = File.ReadAllText(datei("sql"))
-        Assert.Contains("INSERT INTO TestTable", skript)
+        Assert.Contains("INSERT INTO ixuser (id, name)", skript)
         Assert.Contains("'admin'", skript)
         Assert.EndsWith("COMMIT", skript.TrimEnd())
     End Sub
