@@ -1079,8 +1079,13 @@ Imports System.Text.RegularExpressions
         Try
             Dim msg As MsgBoxResult = MsgBox("Wollen Sie das SQL-Statement wirklich löschen?", MsgBoxStyle.Question + MsgBoxStyle.YesNo)
             If msg = MsgBoxResult.Yes Then
-                m_DicOfSqlTextboxes.Remove(m_SelTabPage.Tag)
-                TabSQL.TabPages.Remove(m_SelTabPage)
+                ' The statement's own tab is closed, whichever tab is selected. A statement that
+                ' has no open tab leaves the tabs as they are.
+                Dim sqlId As Integer = CInt(trv1.SelectedNode.Name)
+                If m_DicOfSqlTextboxes.ContainsKey(sqlId) Then
+                    TabSQL.TabPages.Remove(m_DicOfSqlTextboxes.Item(sqlId).Parent)
+                    m_DicOfSqlTextboxes.Remove(sqlId)
+                End If
                 DBLayer.DeleteSQLByAutoid(m_ds, CInt(trv1.SelectedNode.Name))
                 m_Katname = trv1.SelectedNode.Parent.Text
                 trv1.SelectedNode.Remove()

@@ -54,7 +54,9 @@ Public Class BaumTests
 
         U.Ds.ExcecuteNonQuery("insert into t_daten_export_zuw (sqlid, grpid) values (" & sql.Name & ", 2)")
         Baum(p).SelectedNode = sql
+        Ctl(Of TabControl)(p, "TabSQL").SelectedIndex = 0
         Assert.Equal({"Wollen Sie das SQL-Statement wirklich löschen?"}, MitDialogen(Sub() Klick(p, "cmsSqlDel_Click")))
+        Assert.Equal({"SQL"}, Ctl(Of TabControl)(p, "TabSQL").TabPages.Cast(Of TabPage).Select(Function(t) t.Text))
         Assert.Equal(0, DBLayer.GetSQLsByKategorie(U.Ds, CInt(kat.Name)).Rows.Count)
         Dim katNeu = Baum(p).Nodes(0).Nodes(kat.Name)
         Assert.Equal(0, katNeu.Nodes.Count)
