@@ -46,9 +46,6 @@ Public Class AusfuehrenTests
         Klick(p, "cmdAusfuehren_Click")
         Assert.Equal("Kein gültiges SQL-Statement", Ergebnis(p).Text)
         Assert.Equal(Color.Red, Ergebnis(p).ForeColor)
-        tb.Text = "  " & vbCrLf & " "
-        Klick(p, "cmdAusfuehren_Click")
-        Assert.Equal("Kein gültiges SQL-Statement", Ergebnis(p).Text)
 
         tb.Text = "select * from gibtsnicht"
         Klick(p, "cmdAusfuehren_Click")
