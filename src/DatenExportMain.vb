@@ -975,10 +975,8 @@ Imports System.Text.RegularExpressions
     Private Sub tbsql_Leave(sender As System.Object, e As System.EventArgs) Handles tbsql.Leave
         Try
             Dim verlassen As FCTB.FastColoredTextBox = DirectCast(sender, FCTB.FastColoredTextBox)
-            If verlassen IsNot Nothing Then
-                m_tbsqlCursorPos = verlassen.SelectionStart
-                m_tbsqlZeile = verlassen.SelectionLength
-            End If
+            m_tbsqlCursorPos = verlassen.SelectionStart
+            m_tbsqlZeile = verlassen.SelectionLength
         Catch ex As Exception
             LogHandler.ShowError(GetType(DatenExportMain), "Fehler " & ex.Message, ex)
         End Try
@@ -1086,7 +1084,7 @@ Imports System.Text.RegularExpressions
                     TabSQL.TabPages.Remove(m_DicOfSqlTextboxes.Item(sqlId).Parent)
                     m_DicOfSqlTextboxes.Remove(sqlId)
                 End If
-                DBLayer.DeleteSQLByAutoid(m_ds, CInt(trv1.SelectedNode.Name))
+                DBLayer.DeleteSQLByAutoid(m_ds, sqlId)
                 m_Katname = trv1.SelectedNode.Parent.Text
                 trv1.SelectedNode.Remove()
 
