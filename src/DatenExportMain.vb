@@ -1428,7 +1428,7 @@ Imports System.Text.RegularExpressions
         End Try
     End Sub
 
-    Private Sub trvZuw_NodeMouseClick(sender As Object, e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles trv_tabellen.NodeMouseClick
+    Private Sub trv_tabellen_NodeMouseClick(sender As Object, e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles trv_tabellen.NodeMouseClick
         Dim Node As TreeNode = trv_tabellen.GetNodeAt(e.X, e.Y)
         trv_tabellen.SelectedNode = Node
         Dim dr As DataRow = DirectCast(Node.Tag, DataRow)
