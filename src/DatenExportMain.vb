@@ -771,17 +771,17 @@ Imports System.Text.RegularExpressions
             ' DragOver left the hovered category selected, so SelectedNode is the drop target
             ' here. With no selected node the node goes back to the top level and no database
             ' update is made.
-            Dim sourceNode As TreeNode = target.SelectedNode
+            Dim targetNode As TreeNode = target.SelectedNode
             draggedNode.Remove()
-            If sourceNode Is Nothing Then
+            If targetNode Is Nothing Then
                 target.Nodes.Add(draggedNode)
             Else
                 'Knoten hinzufügen
-                sourceNode.Nodes.Add(draggedNode)
+                targetNode.Nodes.Add(draggedNode)
                 ' Only the stored kategorieid changes, and the Name of the target category is the
                 ' new id.
                 Dim iup As New BLL.InsertUpateManager(m_ds, "t_daten_export")
-                iup.AddDataParameter("kategorieid", sourceNode.Name)
+                iup.AddDataParameter("kategorieid", targetNode.Name)
                 iup.AddWhereParameter("autoid", draggedNode.Tag("autoid"))
                 iup.PerformUpdate()
 
