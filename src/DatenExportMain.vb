@@ -721,7 +721,7 @@ Imports System.Text.RegularExpressions
             Dim target As TreeView = sender
             ' Move only within the TreeView1 control.
             ' Retrieve the node at the drop location.
-            Dim targetPoint As Point = ((CType(sender, TreeView))).PointToClient(New Point(e.X, e.Y))
+            Dim targetPoint As Point = target.PointToClient(New Point(e.X, e.Y))
 
             ' Retrieve the node at the drop location.
             Dim targetNode As TreeNode = target.GetNodeAt(targetPoint)
