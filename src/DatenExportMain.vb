@@ -567,7 +567,6 @@ Imports System.Text.RegularExpressions
             Dim Startpos As Integer = aktuelleTextbox.SelectionStart
             Dim LineEnd As Integer = aktuelleTextbox.Selection.End.iLine
             Dim linestart As Integer = aktuelleTextbox.Selection.Start.iLine
-            Dim anzLines As Integer = aktuelleTextbox.LinesCount
             Dim loopcounter = 0
             Dim ausgabeTextbox As String = ""
             For Each zeile In aktuelleTextbox.Lines
@@ -611,7 +610,6 @@ Imports System.Text.RegularExpressions
             Dim Startpos As Integer = aktuelleTextbox.SelectionStart
             Dim LineStart As Integer = aktuelleTextbox.Selection.Start.iLine
             Dim LineEnd As Integer = aktuelleTextbox.Selection.End.iLine
-            Dim anzLines As Integer = aktuelleTextbox.LinesCount
             Dim loopcounter = 0
             Dim ausgabeTextbox As String = ""
             For Each zeile In aktuelleTextbox.Lines

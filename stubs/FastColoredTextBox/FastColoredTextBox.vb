@@ -118,12 +118,6 @@ Namespace FastColoredTextBoxNS
             End Get
         End Property
 
-        Public ReadOnly Property LinesCount As Integer
-            Get
-                Return Lines.Length
-            End Get
-        End Property
-
         Public ReadOnly Property Selection As Range
             Get
                 Return New Range(Me)
