@@ -1764,7 +1764,6 @@ Imports System.Text.RegularExpressions
     Private Sub AktuelleFastColorTextboxSetzen()
         Try
             If m_SelTabPage IsNot Nothing Then
-                Dim dummybox As New FastColoredTextBoxNS.FastColoredTextBox
                 m_SelectedFSCBox = m_DicOfSqlTextboxes.Item(m_SelTabPage.Tag)
             End If
 
