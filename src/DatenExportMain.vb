@@ -1409,14 +1409,14 @@ Imports System.Text.RegularExpressions
             ' Column names go in bare and every other node name in brackets, so a table node
             ' Kunden inserts "[Kunden]".
             If dr.Table.Columns.Contains("column_id") = True Then
-                Dim test As String = m_SelectedFSCBox.Text
-                test = test.Insert(m_tbsqlCursorPos, sDraggedText)
-                m_SelectedFSCBox.Text = test
+                Dim sEditorText As String = m_SelectedFSCBox.Text
+                sEditorText = sEditorText.Insert(m_tbsqlCursorPos, sDraggedText)
+                m_SelectedFSCBox.Text = sEditorText
             Else
-                Dim test As String = m_SelectedFSCBox.Text
+                Dim sEditorText As String = m_SelectedFSCBox.Text
 
-                test = test.Insert(m_tbsqlCursorPos, "[" & sDraggedText & "]")
-                m_SelectedFSCBox.Text = test
+                sEditorText = sEditorText.Insert(m_tbsqlCursorPos, "[" & sDraggedText & "]")
+                m_SelectedFSCBox.Text = sEditorText
 
             End If
 
